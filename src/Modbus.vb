@@ -1033,7 +1033,7 @@ Module Modbus
         Dim s As String
         Dim i As Single
         Do
-            s = frmMain.Comm1.ReadByte()
+            s = If(frmMain.Comm1.BytesToRead > 0, frmMain.Comm1.ReadExisting(), "")
         Loop While s <> ""
     End Sub
     ''' <summary>

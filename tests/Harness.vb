@@ -41,6 +41,11 @@ Module Harness
         Return device
     End Function
 
+    ' The bytes written in decimal, separated by spaces, as txtTx shows them.
+    Function Bytes(ByVal s As String) As Byte()
+        Return s.Split(" "c).Select(Function(x) CByte(x)).ToArray()
+    End Function
+
     ' Reads exactly n bytes from the device end.
     Function ReadFrame(ByVal n As Integer) As Byte()
         Dim b(n - 1) As Byte
