@@ -775,7 +775,7 @@ Module Modbus
             LRC = LRC + OutBuf(i)
             LRC = LRC And &HFFs
         Next
-        LRC = 256
+        LRC = (256 - LRC) And &HFFs
         CalcTxLRC = LRC
     End Function
     Public Function CalcRxLRC(ByRef iNumChs As Short) As Short
@@ -786,7 +786,7 @@ Module Modbus
             LRC = LRC + InBuf(i)
             LRC = LRC And &HFFs
         Next
-        LRC = 256
+        LRC = 256 - LRC
         If LRC = 256 Then LRC = 0
 
         CalcRxLRC = LRC
