@@ -15,15 +15,16 @@ int ioctl(int fd, unsigned long request, ...)
     static int (*real_ioctl)(int, unsigned long, ...);
     va_list ap;
     void *arg;
-    int *bits;
+    int *bits, r;
 
     va_start(ap, request);
     arg = va_arg(ap, void *);
     va_end(ap);
     if (!real_ioctl)
         real_ioctl = (int (*)(int, unsigned long, ...))dlsym(RTLD_NEXT, "ioctl");
-    if (real_ioctl(fd, request, arg) == 0)
-        return 0;
+    r = real_ioctl(fd, request, arg);
+    if (r != -1)
+        return r;
     bits = arg;
     switch (request) {
     case TIOCMGET: *bits = lines; return 0;
