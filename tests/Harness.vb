@@ -1,8 +1,3 @@
-Imports System.IO.Ports
-Imports System.Threading
-Imports System.Windows.Forms
-Imports WindowsApplication1
-
 ' The tests share the program's one main window and the device end of the
 ' pseudo-terminal pair that tests/run.sh makes, so they run one at a time.
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>

@@ -1,6 +1,3 @@
-Imports WindowsApplication1
-Imports Xunit
-
 ' The module's helper calls, after the window has loaded (so InitArrays has run).
 Public Class HelperTests
     <Fact>

@@ -1,6 +1,3 @@
-Imports WindowsApplication1
-Imports Xunit
-
 ' Send with each item of cboFunction, the test playing the device on the other end.
 Public Class RequestTests
     ' The frame that reaches the device, and for a read, the reply as it shows in txtValues.

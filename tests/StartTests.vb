@@ -1,6 +1,3 @@
-Imports WindowsApplication1
-Imports Xunit
-
 Public Class StartTests
     <Fact>
     Public Sub LoadedWindowPutsCrcOnReadRequest()
