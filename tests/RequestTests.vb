@@ -20,9 +20,11 @@ Public Class RequestTests
         f.txtNum.Text = num
         f.txtValues.Text = values
         f.cmdSend.PerformClick()
-        Assert.Equal(Bytes(sent), ReadFrame(Bytes(sent).Length))
+        Dim frame() As Byte = Bytes(sent)
+        Assert.Equal(frame, ReadFrame(frame.Length))
         If reply IsNot Nothing Then
-            device.Write(Bytes(reply), 0, Bytes(reply).Length)
+            frame = Bytes(reply)
+            device.Write(frame, 0, frame.Length)
             PumpUntil(Function() f.txtValues.Text = shown)
             Assert.Equal(shown, f.txtValues.Text)
         End If
@@ -43,7 +45,8 @@ Public Class RequestTests
         f.txtNum.Text = "1"
         f.cmdSend.PerformClick()
         ReadFrame(8)
-        device.Write(Bytes(reply), 0, Bytes(reply).Length)
+        Dim frame() As Byte = Bytes(reply)
+        device.Write(frame, 0, frame.Length)
         PumpUntil(Function() f.txtRx.Text.Replace("  ", " ") = " " & reply)
         Assert.Equal(" " & reply, f.txtRx.Text.Replace("  ", " "))
         Assert.Equal(7, HoldRegs(1))
