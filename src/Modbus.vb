@@ -740,9 +740,8 @@ Module Modbus
         For i = 0 To iNumCh
 
             If frmMain.Comm1.IsOpen Then
-                ' Each byte goes out as a one-character string; the 1252 encoding set in
-                ' OpenComPort1 turns values above 127 back into one byte each.
-                frmMain.Comm1.Write((Chr(OutBuf(i))))
+                ' Each byte goes out as itself, whatever the system's ANSI code page.
+                frmMain.Comm1.Write(New Byte() {OutBuf(i)}, 0, 1)
                 frmMain.txtTx.Text = frmMain.txtTx.Text & " " & Str(OutBuf(i))
             End If
         Next

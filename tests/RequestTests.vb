@@ -30,6 +30,24 @@ Public Class RequestTests
         End If
     End Sub
 
+    ' Bytes above 127 go out as they are where the ANSI code page is not 1252.
+    <Fact>
+    Public Sub SendKeepsHighBytesUnderAnotherCodePage()
+        OpenDevice()
+        Dim f = MainForm()
+        Dim before = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+        Try
+            f.cboFunction.SelectedIndex = 0
+            f.txtStart.Text = "1"
+            f.txtNum.Text = "10"
+            f.cmdSend.PerformClick()
+        Finally
+            Thread.CurrentThread.CurrentCulture = before
+        End Try
+        Assert.Equal(Bytes("1 1 0 0 0 10 188 13"), ReadFrame(8))
+    End Sub
+
     ' A reply from another station, an exception reply and one with a wrong byte count
     ' are received whole but leave the stored register as it was.
     <Theory>
