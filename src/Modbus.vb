@@ -121,14 +121,12 @@ Module Modbus
         Dim iholder As Integer 'character
         Dim sA1, iHi, iLo As Integer
         Dim l As Integer
-        Dim A As Integer 'scrap variable
         CRCHi = Seed1
         CRCLo = Seed2
         For l = 0 To Datalen - 1 'Data length passed
             iholder = Asc(Mid(SNo, l + 1, 1)) 'pick up string character (Note that string character places start at 0)
             sA1 = CRCHi Xor iholder 'exclusive or with new character
             sA1 = sA1 And 255
-            A = CRCH(sA1)
             CRCHi = CRCLo Xor CRCH(sA1) 'take low part of calculated value for which is exclusive or with constant
             CRCHi = CRCHi And 255
             iHi = CRCHi 'Store high byte (call higher order byte)
@@ -148,8 +146,6 @@ Module Modbus
         Dim iholder As Integer 'character
         Dim sA1, iHi, iLo As Integer
         Dim l As Integer
-        Dim A As Integer 'scrap variable
-        Dim lngOut, i As Integer
         ' Both halves start at FF, so the running value begins at FFFF.
         CRCHi = &HFFs
         CRCLo = &HFFs
@@ -161,7 +157,6 @@ Module Modbus
             End If
             sA1 = CRCHi Xor iholder 'exclusive or with new character
             sA1 = sA1 And 255
-            A = CRCH(sA1)
             CRCHi = CRCLo Xor CRCH(sA1) 'take low part of calculated value for which is exclusive or with constant
             CRCHi = CRCHi And 255
             iHi = CRCHi 'Store high byte (call higher order byte)
@@ -171,11 +166,7 @@ Module Modbus
         iHi = CRCHi And 255
         iLo = CRCLo And 255
         ' The returned word is CRCHi * 256 + CRCLo; the same two bytes stay in the globals.
-        i = iHi
-        i = i * 256
-        i = i + iLo ' Form hex word from 2 decimal bytes (high order and lower order byte)
-        lngOut = i
-        CRC16 = lngOut
+        CRC16 = iHi * 256 + iLo ' Form hex word from 2 decimal bytes (high order and lower order byte)
     End Function
     'Call this procedure to initialise
     Public Sub InitArrays()
@@ -1107,7 +1098,7 @@ L0:
             If Sign <> 0 Then PowOfTwo = -1.0# * PowOfTwo
             fp2 = PowOfTwo
         End If
-        IntegerToIEEE754 = CSng(fp2)
+        IntegerToIEEE754 = fp2
     End Function
     ''' <summary>
     ''' Splits fp into the two words of its single-precision form, leaving the top word in lwd32 and
@@ -1120,7 +1111,7 @@ L0:
         Dim iMant As Integer
         Dim iSign As Integer
         Dim iExp As Integer
-        Dim j As Object, ijk As Integer
+        Dim j As Object
         Dim testconvert As Single
         Dim iw2to23 As Integer
         Dim powoftwo As Single
@@ -1181,7 +1172,6 @@ L0:
 
             'Finally put 0-15 into 2 byte word
             'Get lower word
-            ijk = 65535
             lwd10 = iMant Mod 65536
         Else
             iSign = 0
