@@ -1184,7 +1184,7 @@ L0:
     End Sub
     ''' <summary>
     ''' Returns TIMEOUT when more than iTimeinterval seconds have passed since uOld_time, otherwise
-    ''' 0; both are seconds since midnight as given by Timer.
+    ''' NOERROR; both are seconds since midnight as given by Timer.
     ''' </summary>
     Public Function CheckTime(ByRef uOld_time As Single, ByRef iTimeinterval As Single) As Short
         Dim uNew_time As Single
@@ -1211,7 +1211,7 @@ L0:
         If iElapsed_time > iTimeinterval Then
             CheckTime = TIMEOUT
         Else
-            CheckTime = 0
+            CheckTime = NOERROR
         End If
 
     End Function

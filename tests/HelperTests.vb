@@ -27,7 +27,7 @@ Public Class HelperTests
     <Fact>
     Public Sub CheckTimeTimesOutOnceIntervalHasPassed()
         Dim now As Single = DateAndTime.Timer
-        Assert.Equal(0S, CheckTime(now, 100))
+        Assert.Equal(NOERROR, CheckTime(now, 100))
         Assert.Equal(TIMEOUT, CheckTime(now - 10, 5))
         ' A start later than now was before midnight: some 86390 seconds ago.
         Assert.Equal(TIMEOUT, CheckTime(now + 10, 5))
